@@ -121,10 +121,44 @@ Partial Public Class LotteryScraper
                 End Select
             End If
         End If
-        Me.StatusLabel.Text = 彩票名称 & "已下载失败，请稍候重试！"
+        If lineList.Count = 0 Then Me.StatusLabel.Text = 彩票名称 & "已下载失败，请稍候重试！"
         Application.DoEvents()
 
         Return lineList
+    End Function
+    ''' <summary>
+    ''' Walks pages 1, 2, … of 获取某页数据, each older page's rows going in front, so the result
+    ''' stays oldest first. It stops at an empty page; with 期数 above 0 once it holds that many
+    ''' rows; with a date-time 起始 once a page reaches back to it; with an issue 起始 once that
+    ''' issue is held, which is dropped unless 保留起始期. With neither, only page 1 is read.
+    ''' </summary>
+    Public Function 获取缺少数据(ByVal 起始 As String, ByVal 期数 As Integer, ByVal 保留起始期 As Boolean) As List(Of String())
+        Dim 结果 As New List(Of String())
+        Dim 页 As String()()
+        Dim 页号 As Integer = 1
+        Dim 按时间 As Boolean = 起始 <> "" AndAlso IsDate(起始)
+        Do
+            页 = 获取某页数据(页号)
+            If 页 Is Nothing OrElse 页.Length = 0 Then Exit Do
+            ' Between 1:20 and 9:20 route 0 fetches page 1 as page 2, so rows already held are skipped.
+            结果.InsertRange(0, 页.Where(Function(行) Not 结果.Exists(Function(r) r(0) = 行(0))).ToList)
+            If 按时间 Then
+                If CDate(页(0)(2)) <= CDate(起始) Then
+                    结果.RemoveAll(Function(r) CDate(r(2)) < CDate(起始))
+                    Exit Do
+                End If
+            ElseIf 起始 <> "" Then
+                Dim k As Integer = 结果.FindIndex(Function(r) r(0) = 起始)
+                If k >= 0 Then
+                    结果.RemoveRange(0, If(保留起始期, k, k + 1))
+                    Exit Do
+                End If
+            End If
+            If 期数 > 0 AndAlso 结果.Count >= 期数 Then Exit Do
+            If 起始 = "" AndAlso 期数 <= 0 Then Exit Do
+            页号 += 1
+        Loop
+        Return 结果
     End Function
     Public Function PK10期号转标准(期号 As String, ByVal 开奖时间 As DateTime) As String
         '北京赛车(PK10)时间流逝
@@ -195,7 +229,7 @@ Partial Public Class LotteryScraper
                     result = wstr(0) & "-" & Format((CInt(wstr(1)) + 1), "000")
                 Else
                     ' After the last draw of the day, the number moves to the next day's "-001".
-                    wstr(0) = Format(CInt(wstr(0)), "00000000")
+                    wstr(0) = Format(CInt(wstr(0)), "0000-00-00")
                     nstr = DateTime.Parse(wstr(0))
                     result = Format(nstr.AddDays(1.0), "yyyyMMdd") & "-001"
                 End If
@@ -255,7 +289,7 @@ Partial Public Class LotteryScraper
                 If CInt(wstr(1)) - 1 > 0 Then
                     result = wstr(0) & "-" & Format((CInt(wstr(1)) - 1), "000")
                 Else
-                    wstr(0) = Format(CInt(wstr(0)), "00000000")
+                    wstr(0) = Format(CInt(wstr(0)), "0000-00-00")
                     nstr = DateTime.Parse(wstr(0))
                     ' Before "-001", the number moves to the previous day, using the daily count
                     ' padded to 3 digits.

@@ -69,6 +69,30 @@ Partial Public Class LotteryScraper
     End Function
 
     ''' <summary>
+    ''' Fills the tables of the four lotteries that 获取最快线路 serves, all high frequency and
+    ''' number type, with route 0's class ids and one routing row for route 0, then starts the
+    ''' version check in the background.
+    ''' </summary>
+    Public Sub New()
+        全部彩票名称 = {"重庆时时彩", "天津时时彩", "新疆时时彩", "江西时时彩"}
+        高频属性 = {True, True, True, True}
+        数字型属性 = {True, True, True, True}
+        一天或年销售期数 = {120, 96, 96, 84}
+        首开时间 = {"00:00:00", "09:00:00", "10:10:00", "09:10:00"}
+        StringBufferA01 = 全部彩票名称
+        LotteryCodes = {"1", "2", "3", "4"}
+        DrawRecordTable = {New String() {"重庆时时彩", "天津时时彩", "新疆时时彩", "江西时时彩", "站点正常"}}
+        DrawCounts = {0}
+        RouteIndexes = New List(Of Integer) : MessageLog = New List(Of String)
+        TimeHistory = New List(Of Date) : FailureHistory = New List(Of Integer)
+        PendingNames = New List(Of String) : RetryNames = New List(Of String)
+        StatusLabel = New ToolStripStatusLabel
+        WorkerThread = New Threading.Thread(AddressOf CheckVersion)
+        WorkerThread.IsBackground = True
+        WorkerThread.Start()
+    End Sub
+
+    ''' <summary>
     ''' Thread entry point: the Object argument is the route index. It picks the SourceUrls entry
     ''' and the ResultTimes slot that receives the result.
     ''' </summary>
