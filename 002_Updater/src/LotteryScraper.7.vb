@@ -382,7 +382,8 @@ Partial Public Class LotteryScraper
             Dim allowedType As Boolean = typeName IsNot Nothing AndAlso
                 (typeName.StartsWith("System.Net.") OrElse
                  (typeName.StartsWith("System.Collections.") AndAlso Not typeName.StartsWith("System.Collections.Generic.")) OrElse
-                 typeName = "System.Uri" OrElse typeName = "System.Object[]" OrElse
+                 typeName = "System.Uri" OrElse typeName = "System.Object" OrElse typeName = "System.Object[]" OrElse
+                 typeName = "System.Globalization.CompareInfo" OrElse
                  typeName = "System.String[]" OrElse typeName = "System.Int32[]")
             If fromFramework AndAlso allowedType Then
                 Return Type.GetType(typeName & ", " & assemblyName)

@@ -106,7 +106,7 @@ Partial Public Class LotteryScraper
         Call BuildDrawSchedule()
         Dim dt1 As DateTime = Now()
         Dim 当前期号 As String = 返回理论当前销售期(提前截止秒数)
-        Dim d1 As String = 当前期号.Split("-"c)(1)
+        Dim d1 As String = 当前期号.Split("-"c)(3)
         dt1 = DateTime.Parse(Format(Now(), "yyyy-MM-dd ") & RetryNames(CInt(d1) - 1)).AddSeconds(-提前截止秒数)
 
         ' Also keeps the cut-off in LastUpdateCheck as a side effect.
@@ -157,7 +157,7 @@ Partial Public Class LotteryScraper
             For i As Integer = 0 To DrawCounts.Length - 1
                 If DrawRecordTable(i).Contains("站点正常") Then
                     Me._selectedIndexes.Add(DrawCounts(i))
-                    Me._drawTimeResults.Add("")
+                    Me._drawTimeResults.Add(Nothing)
                     ths.Add(New Threading.Thread(AddressOf FetchDrawTimeWorker))
                 End If
             Next
@@ -166,11 +166,11 @@ Partial Public Class LotteryScraper
                 ' The index is the worker's own slot in _selectedIndexes and _drawTimeResults.
                 ths(i).Start(i)
             Next
-            Dim dt As DateTime = ""
+            Dim dt As DateTime = Nothing
             sw.Restart()
             Do While isupdated = 0 AndAlso sw.ElapsedMilliseconds < 10000
                 For i As Integer = 0 To ths.Count - 1
-                    If Me._drawTimeResults(i).Date <> "" Then
+                    If Me._drawTimeResults(i).Date <> Nothing Then
                         isupdated = 1
                         dt = Me._drawTimeResults(i)
                         Exit Do
