@@ -43,11 +43,14 @@ Public Class formulafavorite
             dgv1.Rows.Add(a.ChildNodes(i).InnerText.Split("$"c))
         Next
         a = Nothing
+        ' The first row became current while it was still empty, so it is loaded here.
+        dgv1_CurrentCellChanged(dgv1, EventArgs.Empty)
     End Sub
 
     Private Sub dgv1_CurrentCellChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dgv1.CurrentCellChanged
         Dim l As String
-        If Me.dgv1.CurrentCell Is Nothing Then Exit Sub
+        ' Mono's grid makes a new row current before it sets the row's values.
+        If Me.dgv1.CurrentCell Is Nothing OrElse Me.dgv1.CurrentRow.Cells(1).Value Is Nothing Then Exit Sub
 
         ' The key must split into exactly three parts, as written by the add button.
         l = dgv1.Item(1, Me.dgv1.CurrentCell.RowIndex).Value.ToString
