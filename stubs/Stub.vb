@@ -37,7 +37,7 @@ Module Stub
     Function Answer(ByVal request As HttpListenerRequest) As String
         Dim path As String = request.Url.AbsolutePath
         If path = "/php/open_trend.php" Then Return DrawPage(request.QueryString("classid"), CInt(request.QueryString("from")))
-        If path = "/jrsc_vernum" Then Return IO.File.ReadAllText(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "jrsc_vernum")).Trim()
+        If path = "/jrsc_vernum" Then Return IO.File.ReadAllLines(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "jrsc_vernum")).Last().Trim()
         If path = "/api/time" Then Return "<html><body data-raw-time='" & CLng((DateTime.UtcNow - New DateTime(1970, 1, 1)).TotalSeconds) & "'></body></html>"
         If path.EndsWith(".xml") Then Return Feed(IO.Path.GetFileNameWithoutExtension(path))
         Return Nothing

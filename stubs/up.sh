@@ -14,7 +14,7 @@ cert=/usr/local/share/ca-certificates/m.sojson.com.crt key=/etc/ssl/private/m.so
 if [ ! -f "$cert" ]; then
   openssl req -x509 -newkey rsa:2048 -nodes -days 3650 -subj /CN=m.sojson.com \
     -addext subjectAltName=DNS:m.sojson.com -keyout "$key" -out "$cert" 2>/dev/null
-  update-ca-certificates >/dev/null
+  update-ca-certificates >/dev/null 2>&1
   cert-sync --quiet /etc/ssl/certs/ca-certificates.crt
 fi
 if ! (exec 3<>/dev/tcp/127.0.0.1/80) 2>/dev/null; then
