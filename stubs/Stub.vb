@@ -5,8 +5,6 @@
 '   update.example /jrsc_vernum           the data module's published version (file jrsc_vernum)
 '   f.apiplus.net /<feed>.xml             the feeds of 返回低频彩票数据
 '   m.sojson.com /api/time                the current Unix time (HTTPS through socat, see up.sh)
-Imports System.Net
-Imports System.Text
 
 Module Stub
     ' Route 0's class ids, as LotteryScraper's Sub New gives them, with their draws per day.

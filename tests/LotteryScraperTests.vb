@@ -1,6 +1,3 @@
-Imports System.Net
-Imports Updater
-
 ''' <summary>
 ''' The data module through the stub server (stubs/up.sh): downloads, routes, time, feeds, the
 ''' version check, and the rules that rest on the tables that Sub New fills.

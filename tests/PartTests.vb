@@ -1,6 +1,3 @@
-Imports System.Text
-Imports 宗师计划
-
 ''' <summary>
 ''' The program's windows as its user drives them, on the main window's default instance, which
 ''' formulafavorite and formulasearch use too.
