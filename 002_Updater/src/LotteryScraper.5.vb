@@ -137,14 +137,15 @@ Partial Public Class LotteryScraper
         Dim 页 As String()()
         Dim 页号 As Integer = 1
         Dim 按时间 As Boolean = 起始 <> "" AndAlso IsDate(起始)
+        Dim 起始时间 As Date = If(按时间, CDate(起始), Nothing)
         Do
             页 = 获取某页数据(页号)
             If 页 Is Nothing OrElse 页.Length = 0 Then Exit Do
             ' Between 1:20 and 9:20 route 0 fetches page 1 as page 2, so rows already held are skipped.
             结果.InsertRange(0, 页.Where(Function(行) Not 结果.Exists(Function(r) r(0) = 行(0))).ToList)
             If 按时间 Then
-                If CDate(页(0)(2)) <= CDate(起始) Then
-                    结果.RemoveAll(Function(r) CDate(r(2)) < CDate(起始))
+                If CDate(页(0)(2)) <= 起始时间 Then
+                    结果.RemoveAll(Function(r) CDate(r(2)) < 起始时间)
                     Exit Do
                 End If
             ElseIf 起始 <> "" Then
