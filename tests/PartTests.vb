@@ -175,6 +175,8 @@ Public Class PartTests
     Public Sub 全部测试准确率_fills_the_accuracy_of_every_row()
         放入开奖(开奖号码)
         Dim f = 打开收藏夹("2$定位胆-百-胆码", "0156$二星-前二-复式", "3$任选-万十-和尾")
+        ' The current first row must be scored with its own cells, not with what is being edited.
+        f.TextBox1.Text = "9"
         f.Button1.PerformClick()
         Assert.Equal({"25.00%", "50.00%", "50.00%"}, f.dgv1.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(2).Value.ToString))
         f.Close()

@@ -126,10 +126,11 @@ Public Class formulafavorite
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         For i = 0 To Me.dgv1.RowCount - 1
-            ' Moving the current cell fires the cell-change handler. That loads the row into the
-            ' combos and textbox, which are then read as this row's settings, and the resulting
-            ' 正确率 is written to column 2.
+            ' The row is made current and loaded into the combos and textbox, as Load does, since
+            ' the cell-change handler does not fire for the row that is already current. Those are
+            ' then read as this row's settings, and the resulting 正确率 is written to column 2.
             Me.dgv1.CurrentCell = Me.dgv1.Item(0, i)
+            dgv1_CurrentCellChanged(dgv1, EventArgs.Empty)
             formulasearch.applyformula(Me.sc_ComboBox4.Text, Me.sc_ComboBox2.Text, Me.sc_ComboBox1.Text, Me.TextBox1.Text, "测试")
             Me.dgv1.Item(2, i).Value = formulasearch.正确率
 
