@@ -5,7 +5,7 @@
 # and 7z.exe (beside this file) for uncompress. Safe to run again.
 set -e
 cd "$(dirname "$0")"
-pkgs="mono-devel xvfb xauth socat p7zip-full ca-certificates-mono openssl"
+pkgs="mono-devel xvfb xauth socat p7zip-full ca-certificates-mono openssl fonts-wqy-microhei"
 dpkg -s $pkgs >/dev/null 2>&1 || { apt-get update -qq; DEBIAN_FRONTEND=noninteractive apt-get install -y -qq $pkgs >/dev/null; }
 for h in baidu.umaman.com update.example f.apiplus.net m.sojson.com; do
   grep -q " $h\$" /etc/hosts || echo "127.0.0.1 $h" >> /etc/hosts
