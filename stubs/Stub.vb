@@ -66,10 +66,10 @@ Module Stub
 
     ' Ten of today's draws of the feed, oldest first, each "<row expect=" with the issue, then
     ' "opencode" and the whole code, then "opencode" before each number on its own. The name says
-    ' the kind: 11x5 five numbers 01 to 11, k3 three dice, 3d three digits. Two feeds open with a
-    ' header that their parsers drop.
+    ' the kind: 11x5 five numbers 01 to 11, k3 three dice, 3d three digits. Each feed opens with a
+    ' header, which the parsers drop.
     Function Feed(ByVal name As String) As String
-        Dim text As New StringBuilder(If(name = "mmc11x5" OrElse name = "mjuk3", "<xml>", ""))
+        Dim text As New StringBuilder("<xml>")
         For k = 1 To 10
             Dim issue As String = Format(Today, "yyyyMMdd") & Format(k, "000")
             Dim numbers() As String

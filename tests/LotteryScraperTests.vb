@@ -93,6 +93,10 @@ Public Class LotteryScraperTests
         Assert.Equal(10, rows.Count)
         Assert.Equal(Format(Today, "yyyyMMdd") & "001", rows(0)(0))
         Assert.Matches("^(0[1-9]|1[01]){3}$", rows(0)(1))
+        ' A feed that keeps its header piece would list it as a row.
+        rows = 下载器("风火轮11选5").返回低频彩票数据(0)
+        Assert.Equal(10, rows.Count)
+        Assert.Equal(Format(Today, "yyyyMMdd") & "001", rows(0)(0))
         rows = 下载器("江西快3").返回低频彩票数据(1)
         Assert.Equal(10, rows.Count)
         Assert.Matches("^[1-6]{3}$", rows(9)(1))

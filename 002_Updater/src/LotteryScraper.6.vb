@@ -52,6 +52,7 @@ Partial Public Class LotteryScraper
             Try
                 If 彩票名称 = "风火轮11选5" Then
                     临时列表 = 临时字符.Split(New String() {"<row expect=", "\r\n"}, StringSplitOptions.RemoveEmptyEntries).ToList
+                    临时列表.RemoveAt(0)
                     For i1 = 0 To 临时列表.Count - 1
                         列表 = 临时列表(i1).Split(New String() {"opencode"}, StringSplitOptions.RemoveEmptyEntries)
                         ' Resize pads missing parts with Nothing and drops extra ones, so indexes
@@ -89,6 +90,7 @@ Partial Public Class LotteryScraper
                 End If
                 If 彩票名称 = "奇趣快三" Then
                     临时列表 = 临时字符.Split(New String() {"<row expect=", "\r\n"}, StringSplitOptions.RemoveEmptyEntries).ToList
+                    临时列表.RemoveAt(0)
                     For i1 = 0 To 临时列表.Count - 1
                         列表 = 临时列表(i1).Split(New String() {"opencode"}, StringSplitOptions.RemoveEmptyEntries)
                         System.Array.Resize(列表, 7)
@@ -104,6 +106,7 @@ Partial Public Class LotteryScraper
 
                 If 彩票名称 = "秒秒彩分分快三" Then
                     临时列表 = 临时字符.Split(New String() {"<row expect=", "\r\n"}, StringSplitOptions.RemoveEmptyEntries).ToList
+                    临时列表.RemoveAt(0)
                     For i1 = 0 To 临时列表.Count - 1
                         列表 = 临时列表(i1).Split(New String() {"opencode"}, StringSplitOptions.RemoveEmptyEntries)
                         ' Only parts 2 to 8 are read. The wider size just keeps those indexes in
@@ -135,6 +138,7 @@ Partial Public Class LotteryScraper
                 ' the end.
                 If 彩票名称 = "秒秒彩3D" Then
                     临时列表 = 临时字符.Split(New String() {"<row expect=", "\r\n"}, StringSplitOptions.RemoveEmptyEntries).ToList
+                    临时列表.RemoveAt(0)
                     For i1 = 0 To 临时列表.Count - 1
                         列表 = 临时列表(i1).Split(New String() {"opencode"}, StringSplitOptions.RemoveEmptyEntries)
                         System.Array.Resize(列表, 9)
@@ -156,6 +160,7 @@ Partial Public Class LotteryScraper
             Try
                 If 彩票名称 = "江西快3" Then
                     临时列表 = 临时字符.Split(New String() {"<row expect=", "\r\n"}, StringSplitOptions.RemoveEmptyEntries).ToList
+                    临时列表.RemoveAt(0)
                     For i1 = 0 To 临时列表.Count - 1
                         列表 = 临时列表(i1).Split(New String() {"opencode"}, StringSplitOptions.RemoveEmptyEntries)
                         ' A row with no "opencode" part throws here, and the Catch returns the
@@ -166,6 +171,7 @@ Partial Public Class LotteryScraper
                 End If
                 If 彩票名称 = "国30分快三" Then
                     临时列表 = 临时字符.Split(New String() {"<row expect=", "\r\n"}, StringSplitOptions.RemoveEmptyEntries).ToList
+                    临时列表.RemoveAt(0)
                     For i1 = 0 To 临时列表.Count - 1
                         列表 = 临时列表(i1).Split(New String() {"opencode"}, StringSplitOptions.RemoveEmptyEntries)
                         ' Keeps the first three characters. A shorter part throws and ends parsing
@@ -176,6 +182,7 @@ Partial Public Class LotteryScraper
                 End If
                 If 彩票名称 = "数字彩11选5" Then
                     临时列表 = 临时字符.Split(New String() {"<row expect=", "\r\n"}, StringSplitOptions.RemoveEmptyEntries).ToList
+                    临时列表.RemoveAt(0)
                     For i1 = 0 To 临时列表.Count - 1
                         列表 = 临时列表(i1).Split(New String() {"opencode"}, StringSplitOptions.RemoveEmptyEntries)
                         d.Add({列表(0), 列表(1)})
