@@ -128,6 +128,7 @@ Public Class LotteryScraperTests
         Assert.Equal("20131102-003", s.期号转标准("13334-222", "20131102003"))
         Assert.Equal("", s.期号转标准("未知", "1"))
         Assert.Equal(Format(Today, "yyyyMMdd") & "003", s.PK10期号转标准("", Today.AddHours(9).AddMinutes(17)))
+        Assert.Equal(Format(Today.AddDays(-1), "yyyyMMdd") & "003", s.PK10期号转标准("", Today.AddDays(-1).AddHours(9).AddMinutes(17)))
     End Sub
 
     <Fact>
