@@ -25,13 +25,13 @@ Partial Public Class LotteryScraper
                 Me.RetryNames.Add(Format(d1, "HH:mm:ss"))
                 d1 = d1.AddMinutes(5)
             Next
-            d1 = DateTime.Parse("11:30:00")
+            d1 = DateTime.Parse("09:55:00")
             For i As Integer = 24 To 96
                 Me.PendingNames.Add(Format(i, "000"))
                 Me.RetryNames.Add(Format(d1, "HH:mm:ss"))
                 d1 = d1.AddMinutes(10)
             Next
-            d1 = DateTime.Parse("21:10:00")
+            d1 = DateTime.Parse("22:00:00")
             For i As Integer = 97 To 120
                 Me.PendingNames.Add(Format(i, "000"))
                 Me.RetryNames.Add(Format(d1, "HH:mm:ss"))
@@ -76,6 +76,8 @@ Partial Public Class LotteryScraper
         ' 标准期号 is eight date digits, a dash, then the period exactly as in PendingNames. A period
         ' not found gives index -1 and fails.
         Dim d1 As String = 标准期号.Substring(0, 4) & "-" & 标准期号.Substring(4, 2) & "-" & 标准期号.Substring(6, 2) & " " & Me.RetryNames(Me.PendingNames.IndexOf(开奖期号))
+        ' As in 返回理论开奖时间, Tianjin's periods from 90 on are drawn on the next day.
+        If Me.彩票名称 = "天津时时彩" AndAlso CInt(开奖期号) >= 90 Then d1 = Format(DateTime.Parse(d1).AddDays(1), "yyyy-MM-dd HH:mm:ss")
         ' Sales close one minute before the draw time.
         Return DateTime.Parse(d1).AddMinutes(-1)
     End Function
@@ -129,8 +131,8 @@ Partial Public Class LotteryScraper
 
             End If
         Else
-            ' Periods from 84 on are dated the day after the date in 标准期号.
-            If Me.彩票名称 = "天津时时彩" AndAlso CInt(开奖期号) >= 84 Then
+            ' Periods from 90 on are drawn after midnight, on the day after the date in 标准期号.
+            If Me.彩票名称 = "天津时时彩" AndAlso CInt(开奖期号) >= 90 Then
                 Return DateTime.Parse(Format(当前时刻.AddDays(1), "yyyy-MM-dd") & " " & Me.RetryNames(Me.PendingNames.IndexOf(开奖期号)))
             Else
                 Return DateTime.Parse(Format(当前时刻, "yyyy-MM-dd") & " " & Me.RetryNames(Me.PendingNames.IndexOf(开奖期号)))
