@@ -161,6 +161,40 @@ Public Class LotteryScraperTests
     End Sub
 
     <Fact>
+    Public Sub A_page_that_outlives_its_wait_does_not_answer_the_next_fetch()
+        Dim s = 下载器("重庆时时彩")
+        s.获取某页数据(1)
+        Dim server As New HttpListener
+        server.Prefixes.Add("http://127.0.0.1:18080/")
+        server.Start()
+        ' /old stops the wait as it arrives and is answered 0.5 s later, /new after 1.5 s.
+        Dim 回答 As Threading.WaitCallback = Sub(o)
+                                               Dim c As HttpListenerContext = o
+                                               Dim 旧 = c.Request.Url.AbsolutePath = "/old"
+                                               If 旧 Then s.stopxc = True
+                                               Threading.Thread.Sleep(If(旧, 500, 1500))
+                                               Dim body = Encoding.UTF8.GetBytes(c.Request.Url.AbsolutePath)
+                                               c.Response.OutputStream.Write(body, 0, body.Length)
+                                               c.Response.Close()
+                                           End Sub
+        Dim 接收 As New Threading.Thread(Sub()
+                                           Try
+                                               Do : Threading.ThreadPool.QueueUserWorkItem(回答, server.GetContext()) : Loop
+                                           Catch ex As Exception
+                                           End Try
+                                       End Sub) With {.IsBackground = True}
+        接收.Start()
+        Try
+            Dim 旧页 As New Uri("http://127.0.0.1:18080/old"), 新页 As New Uri("http://127.0.0.1:18080/new")
+            Assert.Equal("", s.FetchPageWithCookies(旧页, "", 旧页))
+            s.stopxc = False
+            Assert.Equal("/new", s.FetchPageWithCookies(新页, "", 新页))
+        Finally
+            server.Stop()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub 返回农历_marks_the_leap_month()
         Assert.Contains("闰", LotteryScraper.返回农历(#3/22/2023#))
         Assert.DoesNotContain("闰", LotteryScraper.返回农历(#2/21/2023#))

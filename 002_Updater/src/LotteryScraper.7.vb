@@ -173,6 +173,7 @@ Partial Public Class LotteryScraper
 
         myWatch.Stop()
         myThread.Abort()
+        PendingRequest = Nothing
 
         Return CurrentSourceUrl
     End Function
@@ -194,6 +195,7 @@ Partial Public Class LotteryScraper
             cRequest.Proxy = Nothing '不使用代理,缩短打开时间
             cRequest.CookieContainer = New System.Net.CookieContainer '定义cookie容器
             cRequest.CookieContainer.SetCookies(LotteryScraper.get参数.GetPageUri, CookieHeader) '前一个页面访问后产生的cookies赋值给ie容器
+            PendingRequest = cRequest
             cRequest.BeginGetResponse(AddressOf OnGetResponse, cRequest)
         Catch ex As Exception
             strMsg = strMsg & vbNewLine & "访问地址异常:" & LotteryScraper.get参数.GetPageUri.AbsoluteUri & vbNewLine & ex.Message & vbNewLine
@@ -222,6 +224,7 @@ Partial Public Class LotteryScraper
         Loop
         myWatch.Stop()
         myThread.Abort()
+        PendingRequest = Nothing
         Return CurrentSourceUrl
     End Function
 
@@ -253,6 +256,7 @@ Partial Public Class LotteryScraper
             Dim PostStream As System.IO.Stream = cRequest.GetRequestStream
             PostStream.Write(PostData, 0, PostData.Length) '数组写入流
             PostStream.Close()
+            PendingRequest = cRequest
             cRequest.BeginGetResponse(AddressOf OnPostResponse, cRequest)
         Catch ex As Exception
             cRequest.Abort()
@@ -263,6 +267,8 @@ Partial Public Class LotteryScraper
 
         Dim cRequest As System.Net.HttpWebRequest = TryCast(ar.AsyncState, System.Net.HttpWebRequest)
         Dim cResponse As System.Net.HttpWebResponse
+        ' A response that its fetch no longer waits for is dropped, so it cannot answer a later fetch.
+        If cRequest IsNot PendingRequest Then cRequest.Abort() : Return
 
         Try
             cResponse = TryCast(cRequest.EndGetResponse(ar), System.Net.HttpWebResponse)
@@ -297,6 +303,8 @@ Partial Public Class LotteryScraper
 
         Dim cRequest As System.Net.HttpWebRequest = TryCast(ar.AsyncState, System.Net.HttpWebRequest)
         Dim cResponse As System.Net.HttpWebResponse
+        ' A response that its fetch no longer waits for is dropped, so it cannot answer a later fetch.
+        If cRequest IsNot PendingRequest Then cRequest.Abort() : Return
 
         Try
             cResponse = TryCast(cRequest.EndGetResponse(ar), System.Net.HttpWebResponse)

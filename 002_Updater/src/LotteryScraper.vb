@@ -43,13 +43,14 @@ Partial Public Class LotteryScraper
     Dim DrawCounts() As Integer
 
     Public 版本号 As String, 彩票名称 As String, 更新时间点 As Date, StatusLabel As ToolStripStatusLabel, 线路 As Integer, 失败次数 As Integer, 禁止换线路 As Boolean, stopxc As Boolean
-    Dim CookieHeader As String
+    Dim CookieHeader As String = ""
     Private PageEncoding As Encoding, SourceUrls() As String, ParsedResult As String
     Dim ResultTimes() As Date, WorkerThread As Threading.Thread
     Dim RouteIndexes As List(Of Integer), MessageLog As List(Of String), TimeHistory As List(Of Date), FailureHistory As List(Of Integer)
     Private Shared IsInitialized As Boolean
 
     Dim CurrentSourceUrl As String, PendingNames As List(Of String), RetryNames As List(Of String), LastUpdateCheck As DateTime
+    Dim PendingRequest As System.Net.HttpWebRequest
     Private Shared LunarCalendar As New ChineseLunisolarCalendar
     Private Shared HeavenlyStems As String() = {"", "", "", "", "", "", "", "", "", ""}
     Private Shared EarthlyBranches As String() = {"", "", "", "", "", "", "", "", "", "", "", ""}
