@@ -467,9 +467,9 @@ Partial Public Class LotteryScraper
                 ' If the formatted current time sorts at or before this lottery's 首开时间, every
                 ' page shifts back one more day. Page 1 then maps to yesterday.
                 If Format(Now, "") <= 首开时间(Array.IndexOf(全部彩票名称, 彩票名称)) Then
-                    d2 = Format(Now.AddDays(0 - 页号), "yyyy年MM月dd日")
+                    d2 = Format(Now.AddDays(0 - 页号), "yyyy-MM-dd")
                 Else
-                    d2 = Format(Now.AddDays(1 - 页号), "yyyy年MM月dd日")
+                    d2 = Format(Now.AddDays(1 - 页号), "yyyy-MM-dd")
                 End If
 
                 ser = d2.Split("-"c)
@@ -619,7 +619,7 @@ Partial Public Class LotteryScraper
 
                     If 页号 = 1 Then
                         If 彩票名称 = "北京PK10" Then
-                            If DateTime.Parse(li(0)(2).Split(" "c)(1)) > DateTime.Parse("1:20") And DateTime.Parse(li(0)(2).Split(" "c)(1)) < DateTime.Parse("9:20") Then
+                            If DateTime.Parse(li(0)(2)) > DateTime.Parse("1:20") And DateTime.Parse(li(0)(2)) < DateTime.Parse("9:20") Then
                                 更新时间点 = DateTime.Parse(li(0)(2)).AddMinutes(10)
                             Else
                                 更新时间点 = DateTime.Parse(li(0)(2)).AddMinutes(5)
@@ -877,7 +877,7 @@ Partial Public Class LotteryScraper
 
                     For j = 0 To ls.Count - 1
                         d2(0) = Split(Split(ls(j), " ")(1), vbTab)(0)
-                        d2(1) = Split(Split(ls(j), " ")(1), vbTab)(0)
+                        d2(1) = Split(Split(ls(j), "   ")(1), vbTab)(0)
                         If d2(1) = "" Then Continue For
                         ' d2 is shared across iterations, so Clone is what gives each row its
                         ' own array.
@@ -1075,7 +1075,7 @@ Partial Public Class LotteryScraper
                             If 彩票名称 <> "利方彩票1000" Then
                                 li(j)(0) = li(j)(0).Insert(9, "/")
                             End If
-                            Rc = li(j)(1).Split(","c)
+                            Rc = li(j)(1).Split(" "c)
                             For asi = 0 To Rc.Length - 1
                                 Rc(asi) = Format(CInt(Rc(asi)), "00")
                             Next
