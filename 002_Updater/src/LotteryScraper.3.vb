@@ -38,6 +38,7 @@ Partial Public Class LotteryScraper
         ' Returns after at most 3 seconds even if 7z is still extracting, and no exit code is
         ' read.
         msdos.WaitForExit(3000)
+        msdos.Dispose()
     End Sub
 
     '获取最快的线路

@@ -148,6 +148,7 @@ Partial Public Class LotteryScraper
         Loop
         myst.Stop()
         返回网页源码2 = brx.DocumentText
+        brx.Dispose()
     End Function
 
     Friend Function FetchPageWithCookies(ByVal RefPageURI As System.Uri, ByRef Cookies As String, ByVal GetPageURI As System.Uri) As String
