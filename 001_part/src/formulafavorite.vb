@@ -183,11 +183,11 @@ Public Class formulafavorite
         With Form1
             ' Rows 19, 39 and 99 are the 20th, 40th and 100th rows, so the main grid must have at
             ' least that many rows for these choices.
-            If a.SelectedText = "最近20期" Then
+            If a.Text = "最近20期" Then
                 a.Text = .dgv1.Item(0, 19).Value.ToString
-            ElseIf a.SelectedText = "最近40期" Then
+            ElseIf a.Text = "最近40期" Then
                 a.Text = .dgv1.Item(0, 39).Value.ToString
-            ElseIf a.SelectedText = "最近100期" Then
+            ElseIf a.Text = "最近100期" Then
                 a.Text = .dgv1.Item(0, 99).Value.ToString
             End If
         End With
