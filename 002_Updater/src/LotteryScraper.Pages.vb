@@ -28,15 +28,15 @@ Partial Public Class LotteryScraper
                 End If
 
                 PageEncoding = Encoding.UTF8
-                ' An unknown name gives k = -1, and LotteryCodes(k) then throws outside the
+                ' An unknown name gives k = -1, and Route0Codes(k) then throws outside the
                 ' Try.
-                k = Array.IndexOf(StringBufferA01, 彩票名称)
+                k = Array.IndexOf(Route0Names, 彩票名称)
                 If {"北京赛车", "三分赛车", "五分赛车", "十分赛车", "一分赛车"}.Contains(彩票名称) Then
-                    结果网址 = New Uri("http://baidu.umaman.com/php/open_trend.php?classid=" & LotteryCodes(k) & "&r=0.73381221527606_1381793128112&num=50&from=" & (0 - (页数 - 1)))
+                    结果网址 = New Uri("http://baidu.umaman.com/php/open_trend.php?classid=" & Route0Codes(k) & "&r=0.73381221527606_1381793128112&num=50&from=" & (0 - (页数 - 1)))
                 Else
-                    结果网址 = New Uri("http://baidu.umaman.com/php/open_trend.php?classid=" & LotteryCodes(k) & "&r=0.73381221527606_1381793128112&num=50&ssc=1&from=" & (0 - (页数 - 1)))
+                    结果网址 = New Uri("http://baidu.umaman.com/php/open_trend.php?classid=" & Route0Codes(k) & "&r=0.73381221527606_1381793128112&num=50&ssc=1&from=" & (0 - (页数 - 1)))
                 End If
-                当前网址 = New Uri("http://baidu.umaman.com/?classID=" & LotteryCodes(k))
+                当前网址 = New Uri("http://baidu.umaman.com/?classID=" & Route0Codes(k))
                 Dim z As New 返回网页源码
                 s = z.DownloadPage(结果网址.ToString, Encoding.UTF8)
 
@@ -148,9 +148,9 @@ Partial Public Class LotteryScraper
                 Dim 结果网址, 当前网址 As Uri
                 If 数字型属性(Array.IndexOf(全部彩票名称, 彩票名称)) Then 彩票类型 = "number" Else 彩票类型 = "detail"
                 PageEncoding = Encoding.GetEncoding("gb2312")
-                Dim n As Integer = Array.IndexOf(LotteryTitles, 彩票名称)
-                结果网址 = New Uri("http://www.60bbs.com/ajax.php?m=KaikpCha&k=" & DrawNumberSets(n) & "&n=" & 页号)
-                当前网址 = New Uri("http://www.60bbs.com/kqk_qihao/cqssc/" & DrawNumberSets(n) & ".html")
+                Dim n As Integer = Array.IndexOf(Route1Names, 彩票名称)
+                结果网址 = New Uri("http://www.60bbs.com/ajax.php?m=KaikpCha&k=" & Route1Codes(n) & "&n=" & 页号)
+                当前网址 = New Uri("http://www.60bbs.com/kqk_qihao/cqssc/" & Route1Codes(n) & ".html")
 
                 Dim z As New 返回网页源码
                 s = z.DownloadPage(结果网址.ToString, Encoding.GetEncoding("gb2312"))
@@ -341,12 +341,12 @@ Partial Public Class LotteryScraper
 
                 If 数字型属性(Array.IndexOf(全部彩票名称, 彩票名称)) Then 彩票类型 = "number" Else 彩票类型 = "detail"
                 PageEncoding = Encoding.UTF8
-                Dim l As Integer = Array.IndexOf(DrawStatusesA, 彩票名称)
+                Dim l As Integer = Array.IndexOf(Route3Names, 彩票名称)
 
                 If 页号 = 1 Then
                     Do
                         Try
-                            当前网址 = New Uri("" & DrawStatusesB(l) & "" & Format(Now, ""))
+                            当前网址 = New Uri("" & Route3Codes(l) & "" & Format(Now, ""))
                             d3 = FetchPageWithCookies(当前网址, CookieHeader, 当前网址)
                             ' Continue Do here targets the inner Do. Only today's page is
                             ' fetched again, without touching 失败次数, until text arrives or
@@ -406,7 +406,7 @@ Partial Public Class LotteryScraper
                     Loop
                 Else
                     日期 = Format(Now.AddDays(1 - 页号), "")
-                    当前网址 = New Uri("" & DrawStatusesB(l) & "" & 日期)
+                    当前网址 = New Uri("" & Route3Codes(l) & "" & 日期)
                     d3 = FetchPageWithCookies(当前网址, CookieHeader, 当前网址)
                     If d3 = "" And Not stopxc Then
                         失败次数 += 1
@@ -657,21 +657,21 @@ Partial Public Class LotteryScraper
                 ' depends on the machine's language.
                 Dim k = Format(Now.AddDays(1 - 页号), "dd MMMM yyyy")
                 PageEncoding = Encoding.UTF8
-                Dim i As Integer = Array.IndexOf(PrizeLevelsA, 彩票名称)
+                Dim i As Integer = Array.IndexOf(Route7Names, 彩票名称)
                 ' If the name matches none of these cases, both Uris are still Nothing when
                 ' passed on below.
                 If 彩票名称.Contains("分") Then
                     结果网址 = New Uri("http://www.bwlc.net/trend/afun-" & l7c(l7) & ".html")
-                    当前网址 = New Uri("http://www.bwlc.net/trend/queryByPage/" & k & ".html?lotteryType=" & PrizeLevelsB(i))
+                    当前网址 = New Uri("http://www.bwlc.net/trend/queryByPage/" & k & ".html?lotteryType=" & Route7Codes(i))
                 ElseIf 彩票名称.Contains("秒") Then
                     结果网址 = New Uri("http://www.bwlc.net/trend/fun2-" & l7c(l7) & ".html")
-                    当前网址 = New Uri("http://www.bwlc.net/trend/queryByPage/" & k & ".html?lotteryType=" & PrizeLevelsB(i))
+                    当前网址 = New Uri("http://www.bwlc.net/trend/queryByPage/" & k & ".html?lotteryType=" & Route7Codes(i))
                 ElseIf 彩票名称 = "三公普计" Then
                     结果网址 = New Uri("http://www.bwlc.net/trend/fun4-" & l7c(l7) & ".html")
-                    当前网址 = New Uri("http://www.bwlc.net/trend/queryByPage/" & k & ".html?lotteryType=" & PrizeLevelsB(i))
+                    当前网址 = New Uri("http://www.bwlc.net/trend/queryByPage/" & k & ".html?lotteryType=" & Route7Codes(i))
                 ElseIf 彩票名称.Contains("腾讯分分：") Then
                     结果网址 = New Uri("http://www.bwlc.net/trend/tx-" & l7c(l7) & ".html")
-                    当前网址 = New Uri("http://www.bwlc.net/trend/queryByPage/" & k & ".html?lotteryType=" & PrizeLevelsB(i))
+                    当前网址 = New Uri("http://www.bwlc.net/trend/queryByPage/" & k & ".html?lotteryType=" & Route7Codes(i))
                 End If
                 ' CookieHeader is emptied so this route starts without a cookie from an
                 ' earlier request.
@@ -765,8 +765,8 @@ Partial Public Class LotteryScraper
                 ' "MMM" is the abbreviated month name in the current culture.
                 Dim k = Format(Now.AddDays(1 - 页号), "dd-MMM-yyyy")
                 PageEncoding = Encoding.UTF8
-                Dim i As Integer = Array.IndexOf(PrizeLevelsC, 彩票名称)
-                当前网址 = New Uri("http://www.winokbank.com/en/result/" & k & "/" & PrizeLevelsD(i))
+                Dim i As Integer = Array.IndexOf(Route8Names, 彩票名称)
+                当前网址 = New Uri("http://www.winokbank.com/en/result/" & k & "/" & Route8Codes(i))
                 结果网址 = 当前网址
 
                 Dim z As New 返回网页源码
@@ -851,9 +851,9 @@ Partial Public Class LotteryScraper
                 ' settings.
                 Dim k = Format(Now.AddDays(1 - 页号), "yyyy/MM/dd")
                 PageEncoding = Encoding.UTF8
-                Dim i As Integer = Array.IndexOf(BetTypesA, 彩票名称)
+                Dim i As Integer = Array.IndexOf(Route9Names, 彩票名称)
 
-                当前网址 = New Uri("http://www.teda.cc/kaijiang/?date=" & k & "&game=" & BetTypesB(i))
+                当前网址 = New Uri("http://www.teda.cc/kaijiang/?date=" & k & "&game=" & Route9Codes(i))
                 结果网址 = 当前网址
                 d3 = 返回网页源码2(当前网址.ToString)
 
@@ -937,14 +937,14 @@ Partial Public Class LotteryScraper
                 If 数字型属性(Array.IndexOf(全部彩票名称, 彩票名称)) Then 彩票类型 = "number" Else 彩票类型 = "detail"
 
                 PageEncoding = Encoding.UTF8
-                k = Array.IndexOf(SourceNamesC, 彩票名称)
+                k = Array.IndexOf(Route10Names, 彩票名称)
 
                 ' The same culture rule applies to "/" here. k2 is reused below as the text of
                 ' each row, which does not affect the request because the URL is already
                 ' built.
                 Dim k2 = Format(Now.AddDays(1 - 页号), "MM/dd/yyyy")
                 Dim z1 As New 返回网页源码
-                s = z1.DownloadPage("http://www.hkjc.com/chinese/marksix/last_result.asp?start_date=" & SourceNamesD(k) & "&end_date=" & k2, Encoding.UTF8)
+                s = z1.DownloadPage("http://www.hkjc.com/chinese/marksix/last_result.asp?start_date=" & Route10StartDates(k) & "&end_date=" & k2, Encoding.UTF8)
 
                 If s = "" And Not stopxc Then
                     失败次数 += 1
@@ -1013,10 +1013,10 @@ Partial Public Class LotteryScraper
                 If 数字型属性(Array.IndexOf(全部彩票名称, 彩票名称)) Then 彩票类型 = "number" Else 彩票类型 = "detail"
 
                 PageEncoding = Encoding.UTF8
-                Dim i As Integer = Array.IndexOf(BetTypesC, 彩票名称)
+                Dim i As Integer = Array.IndexOf(Route11Names, 彩票名称)
                 Dim k = Format(Now.AddDays(1 - 页号), "dd-MM-yyyy")
-                结果网址 = New Uri("http://www.btc337.net/index.php?m=home&c=SE&a=index&classid=" & BetTypesD(i) & "&flags=0")
-                当前网址 = New Uri("http://www.btc337.net/index.php?m=home&c=SE&a=index&classid=" & BetTypesD(i) & "&time=" & k)
+                结果网址 = New Uri("http://www.btc337.net/index.php?m=home&c=SE&a=index&classid=" & Route11Codes(i) & "&flags=0")
+                当前网址 = New Uri("http://www.btc337.net/index.php?m=home&c=SE&a=index&classid=" & Route11Codes(i) & "&time=" & k)
                 d3 = FetchPageWithCookies(结果网址, CookieHeader, 当前网址)
 
                 If d3 = "" And Not stopxc Then
@@ -1124,9 +1124,9 @@ Partial Public Class LotteryScraper
                 If 数字型属性(Array.IndexOf(全部彩票名称, 彩票名称)) Then 彩票类型 = "number" Else 彩票类型 = "detail"
 
                 PageEncoding = Encoding.UTF8
-                Dim i As Integer = Array.IndexOf(ChannelNamesA, 彩票名称)
+                Dim i As Integer = Array.IndexOf(Route12Names, 彩票名称)
 
-                结果网址 = New Uri("http://www.czwtv.com/api/details?type=" & ChannelNamesB(i) & "&p=" & 页号)
+                结果网址 = New Uri("http://www.czwtv.com/api/details?type=" & Route12Codes(i) & "&p=" & 页号)
                 当前网址 = 结果网址
                 Dim z As New 返回网页源码
                 d3 = z.DownloadPage(结果网址.ToString, Encoding.UTF8)
@@ -1206,8 +1206,8 @@ Partial Public Class LotteryScraper
                 If 数字型属性(Array.IndexOf(全部彩票名称, 彩票名称)) Then 彩票类型 = "number" Else 彩票类型 = "detail"
                 Dim k = Format(Now.AddDays(1 - 页号), "yyyyMMdd")
                 PageEncoding = Encoding.UTF8
-                Dim i As Integer = Array.IndexOf(ChannelNamesC, 彩票名称)
-                结果网址 = New Uri("http://api.php.stark.air909.com/jsonData/data-" & ChannelNamesD(i) & k & ".json?r=")
+                Dim i As Integer = Array.IndexOf(Route13Names, 彩票名称)
+                结果网址 = New Uri("http://api.php.stark.air909.com/jsonData/data-" & Route13Codes(i) & k & ".json?r=")
 
                 Dim z As New 返回网页源码
                 d3 = z.DownloadPage(结果网址.ToString, Encoding.UTF8)

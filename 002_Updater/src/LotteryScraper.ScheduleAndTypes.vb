@@ -8,12 +8,12 @@ Partial Public Class LotteryScraper
     '农历每月天数中文名称数组
 
     ''' <summary>
-    ''' Fills two parallel lists: PendingNames holds zero-padded periods ("001"...), RetryNames
+    ''' Fills two parallel lists: SchedulePeriods holds zero-padded periods ("001"...), ScheduleTimes
     ''' holds the draw time of day at the same index. Period N sits at index N-1.
     ''' </summary>
     Private Sub BuildDrawSchedule()
-        Me.PendingNames.Clear()
-        Me.RetryNames.Clear()
+        Me.SchedulePeriods.Clear()
+        Me.ScheduleTimes.Clear()
         ' Name must appear in 全部彩票名称; its index also selects 首开时间 and 一天或年销售期数, so the three
         ' arrays stay parallel. An unknown name gives -1 and fails on the lookup.
         Dim 彩票名称编号 As Integer = Array.IndexOf(Me.全部彩票名称, Me.彩票名称)
@@ -21,49 +21,49 @@ Partial Public Class LotteryScraper
         If Me.彩票名称 = "重庆时时彩" Then
             Dim d1 As DateTime = DateTime.Parse("00:00:00")
             For i As Integer = 1 To 23
-                Me.PendingNames.Add(Format(i, "000"))
-                Me.RetryNames.Add(Format(d1, "HH:mm:ss"))
+                Me.SchedulePeriods.Add(Format(i, "000"))
+                Me.ScheduleTimes.Add(Format(d1, "HH:mm:ss"))
                 d1 = d1.AddMinutes(5)
             Next
             d1 = DateTime.Parse("09:55:00")
             For i As Integer = 24 To 96
-                Me.PendingNames.Add(Format(i, "000"))
-                Me.RetryNames.Add(Format(d1, "HH:mm:ss"))
+                Me.SchedulePeriods.Add(Format(i, "000"))
+                Me.ScheduleTimes.Add(Format(d1, "HH:mm:ss"))
                 d1 = d1.AddMinutes(10)
             Next
             d1 = DateTime.Parse("22:00:00")
             For i As Integer = 97 To 120
-                Me.PendingNames.Add(Format(i, "000"))
-                Me.RetryNames.Add(Format(d1, "HH:mm:ss"))
+                Me.SchedulePeriods.Add(Format(i, "000"))
+                Me.ScheduleTimes.Add(Format(d1, "HH:mm:ss"))
                 d1 = d1.AddMinutes(5)
             Next
         ElseIf Me.彩票名称 = "天津时时彩" Then
             Dim d1 As DateTime = DateTime.Parse("09:00:00")
             For i As Integer = 1 To 83
-                Me.PendingNames.Add(Format(i, "000"))
-                Me.RetryNames.Add(Format(d1, "HH:mm:ss"))
+                Me.SchedulePeriods.Add(Format(i, "000"))
+                Me.ScheduleTimes.Add(Format(d1, "HH:mm:ss"))
                 d1 = d1.AddMinutes(10)
             Next
             d1 = DateTime.Parse("23:00:00")
             ' Only the time of day is kept, so times wrap past midnight: period 90 gets 00:00:00
             ' and period 96 gets 01:00:00.
             For i As Integer = 84 To 96
-                Me.PendingNames.Add(Format(i, "000"))
-                Me.RetryNames.Add(Format(d1, "HH:mm:ss"))
+                Me.SchedulePeriods.Add(Format(i, "000"))
+                Me.ScheduleTimes.Add(Format(d1, "HH:mm:ss"))
                 d1 = d1.AddMinutes(10)
             Next
         ElseIf Me.彩票名称 = "江苏快三" Then
             Dim d1 As DateTime = DateTime.Parse(Me.首开时间(彩票名称编号))
             For i As Integer = 1 To Me.一天或年销售期数(彩票名称编号)
-                Me.PendingNames.Add(Format(i, "000"))
-                Me.RetryNames.Add(Format(d1, "HH:mm:ss"))
+                Me.SchedulePeriods.Add(Format(i, "000"))
+                Me.ScheduleTimes.Add(Format(d1, "HH:mm:ss"))
                 d1 = d1.AddMinutes(30)
             Next
         Else
             Dim d1 As DateTime = DateTime.Parse(Me.首开时间(彩票名称编号))
             For i As Integer = 1 To Me.一天或年销售期数(彩票名称编号)
-                Me.PendingNames.Add(Format(i, "000"))
-                Me.RetryNames.Add(Format(d1, "HH:mm:ss"))
+                Me.SchedulePeriods.Add(Format(i, "000"))
+                Me.ScheduleTimes.Add(Format(d1, "HH:mm:ss"))
                 d1 = d1.AddMinutes(10)
             Next
         End If
@@ -73,9 +73,9 @@ Partial Public Class LotteryScraper
         Call BuildDrawSchedule()
         Dim 开奖期号 As String
         开奖期号 = 标准期号.Split("-"c)(1)
-        ' 标准期号 is eight date digits, a dash, then the period exactly as in PendingNames. A period
+        ' 标准期号 is eight date digits, a dash, then the period exactly as in SchedulePeriods. A period
         ' not found gives index -1 and fails.
-        Dim d1 As String = 标准期号.Substring(0, 4) & "-" & 标准期号.Substring(4, 2) & "-" & 标准期号.Substring(6, 2) & " " & Me.RetryNames(Me.PendingNames.IndexOf(开奖期号))
+        Dim d1 As String = 标准期号.Substring(0, 4) & "-" & 标准期号.Substring(4, 2) & "-" & 标准期号.Substring(6, 2) & " " & Me.ScheduleTimes(Me.SchedulePeriods.IndexOf(开奖期号))
         ' As in 返回理论开奖时间, Tianjin's periods from 90 on are drawn on the next day.
         If Me.彩票名称 = "天津时时彩" AndAlso CInt(开奖期号) >= 90 Then d1 = Format(DateTime.Parse(d1).AddDays(1), "yyyy-MM-dd HH:mm:ss")
         ' Sales close one minute before the draw time.
@@ -87,15 +87,15 @@ Partial Public Class LotteryScraper
         Call BuildDrawSchedule()
 
         Dim dt1 As DateTime = Now()
-        For i As Integer = 0 To Me.RetryNames.Count - 1
+        For i As Integer = 0 To Me.ScheduleTimes.Count - 1
             ' Comparing strings works only because times are zero-padded "HH:mm:ss".
-            If Me.RetryNames(i) > Format(dt1, "HH:mm:ss") Then '找到理论第一个比现在时间晚的时间点
+            If Me.ScheduleTimes(i) > Format(dt1, "HH:mm:ss") Then '找到理论第一个比现在时间晚的时间点
                 ' Too close to the draw to still sell it, so the next period is current. The Mod
                 ' turns the last period into the first one.
-                If dt1 < DateTime.Parse(Format(Now(), "yyyy-MM-dd ") & Me.RetryNames(i)).AddSeconds(-提前截止秒数) Then
-                    Return Format(Now(), "yyyy-MM-dd-") & Me.PendingNames(i Mod Me.PendingNames.Count)
+                If dt1 < DateTime.Parse(Format(Now(), "yyyy-MM-dd ") & Me.ScheduleTimes(i)).AddSeconds(-提前截止秒数) Then
+                    Return Format(Now(), "yyyy-MM-dd-") & Me.SchedulePeriods(i Mod Me.SchedulePeriods.Count)
                 Else
-                    Return Format(Now(), "yyyy-MM-dd-") & Me.PendingNames((i + 1) Mod Me.PendingNames.Count)
+                    Return Format(Now(), "yyyy-MM-dd-") & Me.SchedulePeriods((i + 1) Mod Me.SchedulePeriods.Count)
                 End If
             End If
         Next
@@ -109,10 +109,10 @@ Partial Public Class LotteryScraper
         Dim dt1 As DateTime = Now()
         Dim 当前期号 As String = 返回理论当前销售期(提前截止秒数)
         Dim d1 As String = 当前期号.Split("-"c)(3)
-        dt1 = DateTime.Parse(Format(Now(), "yyyy-MM-dd ") & RetryNames(CInt(d1) - 1)).AddSeconds(-提前截止秒数)
+        dt1 = DateTime.Parse(Format(Now(), "yyyy-MM-dd ") & ScheduleTimes(CInt(d1) - 1)).AddSeconds(-提前截止秒数)
 
-        ' Also keeps the cut-off in LastUpdateCheck as a side effect.
-        Me.LastUpdateCheck = dt1
+        ' Also keeps the cut-off in LastSaleCutoff as a side effect.
+        Me.LastSaleCutoff = dt1
         Return dt1
     End Function
 
@@ -125,17 +125,17 @@ Partial Public Class LotteryScraper
         当前时刻 = DateTime.Parse(标准期号.Substring(0, 4) & "-" & 标准期号.Substring(4, 2) & "-" & 标准期号.Substring(6, 2))
         If Me.彩票名称 = "江苏快三" Then
             If 开奖期号 = "01" Then
-                Return DateTime.Parse(Format(当前时刻.AddDays(1), "yyyy-MM-dd") & " " & Me.RetryNames(Me.PendingNames.IndexOf(开奖期号)))
+                Return DateTime.Parse(Format(当前时刻.AddDays(1), "yyyy-MM-dd") & " " & Me.ScheduleTimes(Me.SchedulePeriods.IndexOf(开奖期号)))
             Else
-                Return DateTime.Parse(Format(当前时刻, "yyyy-MM-dd") & " " & Me.RetryNames(Me.PendingNames.IndexOf(开奖期号)))
+                Return DateTime.Parse(Format(当前时刻, "yyyy-MM-dd") & " " & Me.ScheduleTimes(Me.SchedulePeriods.IndexOf(开奖期号)))
 
             End If
         Else
             ' Periods from 90 on are drawn after midnight, on the day after the date in 标准期号.
             If Me.彩票名称 = "天津时时彩" AndAlso CInt(开奖期号) >= 90 Then
-                Return DateTime.Parse(Format(当前时刻.AddDays(1), "yyyy-MM-dd") & " " & Me.RetryNames(Me.PendingNames.IndexOf(开奖期号)))
+                Return DateTime.Parse(Format(当前时刻.AddDays(1), "yyyy-MM-dd") & " " & Me.ScheduleTimes(Me.SchedulePeriods.IndexOf(开奖期号)))
             Else
-                Return DateTime.Parse(Format(当前时刻, "yyyy-MM-dd") & " " & Me.RetryNames(Me.PendingNames.IndexOf(开奖期号)))
+                Return DateTime.Parse(Format(当前时刻, "yyyy-MM-dd") & " " & Me.ScheduleTimes(Me.SchedulePeriods.IndexOf(开奖期号)))
             End If
         End If
     End Function
@@ -156,9 +156,9 @@ Partial Public Class LotteryScraper
             Dim sw As New Stopwatch
             Me._selectedIndexes.Clear()
             Me._drawTimeResults.Clear()
-            For i As Integer = 0 To DrawCounts.Length - 1
-                If DrawRecordTable(i).Contains("站点正常") Then
-                    Me._selectedIndexes.Add(DrawCounts(i))
+            For i As Integer = 0 To RouteNumbers.Length - 1
+                If RouteLotteries(i).Contains("站点正常") Then
+                    Me._selectedIndexes.Add(RouteNumbers(i))
                     Me._drawTimeResults.Add(Nothing)
                     ths.Add(New Threading.Thread(AddressOf FetchDrawTimeWorker))
                 End If
@@ -207,7 +207,7 @@ Partial Public Class LotteryScraper
             Catch ex As Exception
             End Try
             ' Cleared after every attempt, whether it succeeded or not.
-            LotteryScraper.IsInitialized = False
+            LotteryScraper.IsChoosingRoute = False
         End Sub
     End Class
 

@@ -1,7 +1,7 @@
 Imports System.Threading
 
 Partial Public Class LotteryScraper
-    Private DrawRecordTable()() As String
+    Private RouteLotteries()() As String
 
     Private Sub CheckVersion()
 
@@ -43,11 +43,11 @@ Partial Public Class LotteryScraper
 
     '获取最快的线路
     Public Sub 获取最快线路()
-        ' IsInitialized is Shared, so this guard covers every instance, including the helper
+        ' IsChoosingRoute is Shared, so this guard covers every instance, including the helper
         ' instances MeasureLine creates.
-        If IsInitialized Or 禁止换线路 Then Exit Sub
+        If IsChoosingRoute Or 禁止换线路 Then Exit Sub
         If 彩票名称.Contains("重庆") = False And 彩票名称.Contains("新疆") = False And 彩票名称.Contains("江西") = False And 彩票名称.Contains("天津") = False Then Exit Sub
-        IsInitialized = True '防止重入
+        IsChoosingRoute = True '防止重入
 
         Dim ThreadStopWatingCount As Integer
 
@@ -69,19 +69,19 @@ Partial Public Class LotteryScraper
         ' The real label is kept in Lib_tssl_tmp and put back at the end.
         StatusLabel = New ToolStripStatusLabel
 
-        RouteIndexes.Clear()
-        MessageLog.Clear()
-        TimeHistory.Clear()
-        FailureHistory.Clear()
+        CandidateRoutes.Clear()
+        CandidateNewestPeriods.Clear()
+        CandidateUpdateTimes.Clear()
+        CandidateElapsedMs.Clear()
 
         ' The four lists stay parallel: index i in each belongs to the same line, and thread i
         ' receives i.
-        For i = 0 To DrawCounts.Length - 1
-            If DrawRecordTable(i).Contains(彩票名称) Then
-                RouteIndexes.Add(DrawCounts(i))
-                MessageLog.Add("")
-                TimeHistory.Add("1986-1-11")
-                FailureHistory.Add(0)
+        For i = 0 To RouteNumbers.Length - 1
+            If RouteLotteries(i).Contains(彩票名称) Then
+                CandidateRoutes.Add(RouteNumbers(i))
+                CandidateNewestPeriods.Add("")
+                CandidateUpdateTimes.Add("1986-1-11")
+                CandidateElapsedMs.Add(0)
                 tds.Add(New Thread(AddressOf MeasureLine))
             End If
         Next
@@ -120,14 +120,14 @@ Partial Public Class LotteryScraper
 
         Dim MaxTime As String
         ' Lines that failed keep "", so they only match when every line failed.
-        MaxTime = MessageLog.Max
-        For i = 0 To MessageLog.Count - 1
-            If MessageLog(i) = MaxTime Then
-                ' FailureHistory holds milliseconds; among lines with the newest draw the shortest
+        MaxTime = CandidateNewestPeriods.Max
+        For i = 0 To CandidateNewestPeriods.Count - 1
+            If CandidateNewestPeriods(i) = MaxTime Then
+                ' CandidateElapsedMs holds milliseconds; among lines with the newest draw the shortest
                 ' wins, e.g. 420 ms versus 180 ms picks the 180 ms line.
-                If MaxSpeed > FailureHistory(i) Then
-                    MaxSpeed = FailureHistory(i)
-                    SpeedLine = RouteIndexes(i)
+                If MaxSpeed > CandidateElapsedMs(i) Then
+                    MaxSpeed = CandidateElapsedMs(i)
+                    SpeedLine = CandidateRoutes(i)
                 End If
             End If
         Next
@@ -141,7 +141,7 @@ Partial Public Class LotteryScraper
         StatusLabel.Text = "重新获取（" & SpeedLine & "线）"
         System.Windows.Forms.Application.DoEvents()
 
-        IsInitialized = False '防止重入
+        IsChoosingRoute = False '防止重入
     End Sub
 
 
@@ -151,7 +151,7 @@ Partial Public Class LotteryScraper
         Dim 下载类 As New LotteryScraper
 
         下载类.彩票名称 = 彩票名称
-        下载类.线路 = RouteIndexes(i)
+        下载类.线路 = CandidateRoutes(i)
 
         Try
             sp.Restart()
@@ -159,9 +159,9 @@ Partial Public Class LotteryScraper
             sp.Stop()
             If list_kjdata.Count > 0 Then
                 ' The first field of the last row is taken as the newest draw.
-                MessageLog(i) = list_kjdata(list_kjdata.Count - 1)(0)
-                TimeHistory(i) = 下载类.更新时间点
-                FailureHistory(i) = sp.ElapsedMilliseconds
+                CandidateNewestPeriods(i) = list_kjdata(list_kjdata.Count - 1)(0)
+                CandidateUpdateTimes(i) = 下载类.更新时间点
+                CandidateElapsedMs(i) = sp.ElapsedMilliseconds
             End If
         Catch ex As Exception
         End Try

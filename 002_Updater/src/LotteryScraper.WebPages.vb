@@ -156,7 +156,7 @@ Partial Public Class LotteryScraper
         LotteryScraper.get参数.Cookies = Cookies
         LotteryScraper.get参数.GetPageUri = GetPageURI
         Net.ServicePointManager.DefaultConnectionLimit = 10000
-        CurrentSourceUrl = ""
+        FetchedPage = ""
 
         Dim myThread As New System.Threading.Thread(AddressOf Me.SendGetRequest)
         Dim myWatch As New System.Diagnostics.Stopwatch
@@ -165,7 +165,7 @@ Partial Public Class LotteryScraper
         myThread.Start()
         myWatch.Restart()
 
-        Do While CurrentSourceUrl = "" And myWatch.ElapsedMilliseconds < 20000
+        Do While FetchedPage = "" And myWatch.ElapsedMilliseconds < 20000
             System.Windows.Forms.Application.DoEvents()
             If stopxc = True Then
                 Exit Do
@@ -176,7 +176,7 @@ Partial Public Class LotteryScraper
         myThread.Abort()
         PendingRequest = Nothing
 
-        Return CurrentSourceUrl
+        Return FetchedPage
     End Function
 
     Private Sub SendGetRequest()
@@ -212,7 +212,7 @@ Partial Public Class LotteryScraper
         LotteryScraper.post参数.PostMsg = miyao密码
         LotteryScraper.post参数.Proxy = 代理IP
         Net.ServicePointManager.DefaultConnectionLimit = 10000
-        CurrentSourceUrl = ""
+        FetchedPage = ""
 
         Dim myThread As New System.Threading.Thread(AddressOf Me.SendPostRequest)
         Dim myWatch As New System.Diagnostics.Stopwatch
@@ -220,13 +220,13 @@ Partial Public Class LotteryScraper
         myThread.IsBackground = True
         myThread.Start()
         myWatch.Restart()
-        Do While CurrentSourceUrl = "" And myWatch.ElapsedMilliseconds < 10000
+        Do While FetchedPage = "" And myWatch.ElapsedMilliseconds < 10000
             System.Windows.Forms.Application.DoEvents()
         Loop
         myWatch.Stop()
         myThread.Abort()
         PendingRequest = Nothing
-        Return CurrentSourceUrl
+        Return FetchedPage
     End Function
 
     Private Sub SendPostRequest()
@@ -274,7 +274,7 @@ Partial Public Class LotteryScraper
         Try
             cResponse = TryCast(cRequest.EndGetResponse(ar), System.Net.HttpWebResponse)
         Catch ex As Exception
-            CurrentSourceUrl = ""
+            FetchedPage = ""
             cRequest.Abort()
             Return
         End Try
@@ -286,7 +286,7 @@ Partial Public Class LotteryScraper
             If ar Is Nothing Then
                 Exit Sub
             End If
-            CurrentSourceUrl = myStreamReader.ReadToEnd
+            FetchedPage = myStreamReader.ReadToEnd
             CookieHeader = cRequest.CookieContainer.GetCookieHeader(LotteryScraper.get参数.GetPageUri) '获取当前页面cookie
             CookieHeader = CookieHeader.Replace("; ", ";") '去掉cookies的空格
             cRequest.Abort()
@@ -310,7 +310,7 @@ Partial Public Class LotteryScraper
         Try
             cResponse = TryCast(cRequest.EndGetResponse(ar), System.Net.HttpWebResponse)
         Catch ex As Exception
-            CurrentSourceUrl = ""
+            FetchedPage = ""
             cRequest.Abort()
             Return
         End Try
@@ -322,7 +322,7 @@ Partial Public Class LotteryScraper
             If ar Is Nothing Then
                 Exit Sub
             End If
-            CurrentSourceUrl = myStreamReader.ReadToEnd '读取返回的所有信息
+            FetchedPage = myStreamReader.ReadToEnd '读取返回的所有信息
             cRequest.Abort()
             cResponse.Close()
             myStreamReader.Close()

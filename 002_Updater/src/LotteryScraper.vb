@@ -5,33 +5,33 @@ Imports System.Text
 Partial Public Class LotteryScraper
     Public 全部彩票名称() As String, 高频属性() As Boolean, 数字型属性() As Boolean
     Public 一天或年销售期数() As Integer, 首开时间() As String, 末开时间() As String
-    Dim StringBufferA01() As String
-    Dim LotteryCodes() As String
-    Dim LotteryTitles() As String
-    Dim DrawNumberSets() As String
+    Dim Route0Names() As String
+    Dim Route0Codes() As String
+    Dim Route1Names() As String
+    Dim Route1Codes() As String
     Dim DrawDates() As String
     Dim DrawTimesA() As String
     Dim DrawTimesB() As String
-    Dim DrawStatusesA() As String
-    Dim DrawStatusesB() As String
+    Dim Route3Names() As String
+    Dim Route3Codes() As String
     Dim DrawRemarksA() As String
     Dim DrawRemarksB() As String
     Dim SourceNamesA() As String
     Dim SourceNamesB() As String
-    Dim SourceNamesC() As String
-    Dim SourceNamesD() As String
-    Dim PrizeLevelsA() As String
-    Dim PrizeLevelsB() As String
-    Dim PrizeLevelsC() As String
-    Dim PrizeLevelsD() As String
-    Dim BetTypesA() As String
-    Dim BetTypesB() As String
-    Dim BetTypesC() As String
-    Dim BetTypesD() As String
-    Dim ChannelNamesA() As String
-    Dim ChannelNamesB() As String
-    Dim ChannelNamesC() As String
-    Dim ChannelNamesD() As String
+    Dim Route10Names() As String
+    Dim Route10StartDates() As String
+    Dim Route7Names() As String
+    Dim Route7Codes() As String
+    Dim Route8Names() As String
+    Dim Route8Codes() As String
+    Dim Route9Names() As String
+    Dim Route9Codes() As String
+    Dim Route11Names() As String
+    Dim Route11Codes() As String
+    Dim Route12Names() As String
+    Dim Route12Codes() As String
+    Dim Route13Names() As String
+    Dim Route13Codes() As String
     Dim MirrorHostsA() As String
     Dim MirrorHostsB() As String
     Dim MirrorHostsC() As String
@@ -40,16 +40,16 @@ Partial Public Class LotteryScraper
     Dim HistoryLinesB() As String
     Dim HistoryLinesC() As String
     Dim HistoryLinesD() As String
-    Dim DrawCounts() As Integer
+    Dim RouteNumbers() As Integer
 
     Public 版本号 As String, 彩票名称 As String, 更新时间点 As Date, StatusLabel As ToolStripStatusLabel, 线路 As Integer, 失败次数 As Integer, 禁止换线路 As Boolean, stopxc As Boolean
     Dim CookieHeader As String = ""
     Private PageEncoding As Encoding, SourceUrls() As String, ParsedResult As String
     Dim ResultTimes() As Date, WorkerThread As Threading.Thread
-    Dim RouteIndexes As List(Of Integer), MessageLog As List(Of String), TimeHistory As List(Of Date), FailureHistory As List(Of Integer)
-    Private Shared IsInitialized As Boolean
+    Dim CandidateRoutes As List(Of Integer), CandidateNewestPeriods As List(Of String), CandidateUpdateTimes As List(Of Date), CandidateElapsedMs As List(Of Integer)
+    Private Shared IsChoosingRoute As Boolean
 
-    Dim CurrentSourceUrl As String, PendingNames As List(Of String), RetryNames As List(Of String), LastUpdateCheck As DateTime
+    Dim FetchedPage As String, SchedulePeriods As List(Of String), ScheduleTimes As List(Of String), LastSaleCutoff As DateTime
     Dim PendingRequest As System.Net.HttpWebRequest
     Private Shared LunarCalendar As New ChineseLunisolarCalendar
     Private Shared HeavenlyStems As String() = {"", "", "", "", "", "", "", "", "", ""}
@@ -80,13 +80,13 @@ Partial Public Class LotteryScraper
         数字型属性 = {True, True, True, True}
         一天或年销售期数 = {120, 96, 96, 84}
         首开时间 = {"00:00:00", "09:00:00", "10:10:00", "09:10:00"}
-        StringBufferA01 = 全部彩票名称
-        LotteryCodes = {"1", "2", "3", "4"}
-        DrawRecordTable = {New String() {"重庆时时彩", "天津时时彩", "新疆时时彩", "江西时时彩", "站点正常"}}
-        DrawCounts = {0}
-        RouteIndexes = New List(Of Integer) : MessageLog = New List(Of String)
-        TimeHistory = New List(Of Date) : FailureHistory = New List(Of Integer)
-        PendingNames = New List(Of String) : RetryNames = New List(Of String)
+        Route0Names = 全部彩票名称
+        Route0Codes = {"1", "2", "3", "4"}
+        RouteLotteries = {New String() {"重庆时时彩", "天津时时彩", "新疆时时彩", "江西时时彩", "站点正常"}}
+        RouteNumbers = {0}
+        CandidateRoutes = New List(Of Integer) : CandidateNewestPeriods = New List(Of String)
+        CandidateUpdateTimes = New List(Of Date) : CandidateElapsedMs = New List(Of Integer)
+        SchedulePeriods = New List(Of String) : ScheduleTimes = New List(Of String)
         StatusLabel = New ToolStripStatusLabel
         WorkerThread = New Threading.Thread(AddressOf CheckVersion)
         WorkerThread.IsBackground = True
