@@ -7,11 +7,11 @@ Partial Public Class LotteryScraper
     Public Function 手动下载数据(ByVal 方式 As String, ByVal 期数 As Integer,
                       ByVal 天数 As Integer) As List(Of String())
         Dim i As Integer
-        Dim temp2 As Integer
+        Dim dayChanges As Integer
         Dim k As Integer
         Dim s() As String = {}
         Dim lineList As New List(Of String())
-        Dim disconnectedList As New List(Of String())
+        Dim missingList As New List(Of String())
         ' Low-frequency lotteries take their data from 返回低频彩票数据 and skip every trimming step
         ' below.
         If 高频属性(Array.IndexOf(全部彩票名称, 彩票名称)) = False Then
@@ -60,32 +60,32 @@ Partial Public Class LotteryScraper
                     Next
                     ' An empty file makes the index -1 here, and the Catch branch then handles it
                     ' as a failed download.
-                    disconnectedList = 获取缺少数据(lineList(lineList.Count - 1)(0), 0, False)
+                    missingList = 获取缺少数据(lineList(lineList.Count - 1)(0), 0, False)
                 Catch ex As Exception
                     Me.StatusLabel.Text = 彩票名称 & "已下载失败，请稍候重试！"
                     Application.DoEvents()
-                    disconnectedList = 获取缺少数据("", 0, False)
+                    missingList = 获取缺少数据("", 0, False)
                     lineList.Clear()
                 End Try
             Else
                 If 彩票名称 = "HETC" OrElse 彩票名称 = "HET3" Then
-                    disconnectedList = 获取缺少数据("", 期数, False)
+                    missingList = 获取缺少数据("", 期数, False)
                     lineList.Clear()
                 ElseIf 方式 = "全部" Then
                     ' Missing draws are fetched from 00:00:01 of the day 天数 days ago.
-                    disconnectedList = 获取缺少数据(Format(Now.AddDays(-天数), "yyyy/MM/dd") & " 00:00:01", 0, False)
+                    missingList = 获取缺少数据(Format(Now.AddDays(-天数), "yyyy/MM/dd") & " 00:00:01", 0, False)
                     lineList.Clear()
                 ElseIf 方式 = "多期" Then
-                    disconnectedList = 获取缺少数据("", 期数, False)
+                    missingList = 获取缺少数据("", 期数, False)
                     lineList.Clear()
                 Else
                     ' By default only the last 10 days of draws are fetched.
-                    disconnectedList = 获取缺少数据(Format(Now.AddDays(-10), "yyyy/MM/dd") & " 00:00:01", 0, False)
+                    missingList = 获取缺少数据(Format(Now.AddDays(-10), "yyyy/MM/dd") & " 00:00:01", 0, False)
                     lineList.Clear()
                 End If
             End If
-            For i = 0 To disconnectedList.Count - 1
-                lineList.Add(disconnectedList(i))
+            For i = 0 To missingList.Count - 1
+                lineList.Add(missingList(i))
             Next
             If lineList.Count > 0 Then
                 Select Case 方式
@@ -105,13 +105,13 @@ Partial Public Class LotteryScraper
                         ' entry is removed.
                         Dim 标记 As String
                         标记 = (lineList(lineList.Count - 1)(0).Split("-")(0))
-                        temp2 = 0
+                        dayChanges = 0
                         For i = lineList.Count - 1 To 0 Step -1
                             If lineList(i)(0).Split("-")(0) <> 标记 Then
-                                temp2 += 1
+                                dayChanges += 1
                                 标记 = (lineList(i)(0).Split("-")(0))
                             End If
-                            If temp2 = 天数 Then
+                            If dayChanges = 天数 Then
                                 For k = i To 0 Step -1
                                     lineList.RemoveAt(k)
                                 Next

@@ -6,22 +6,22 @@ Partial Public Class LotteryScraper
     ''' <summary>
     ''' Keeps, in order, each character that IsNumeric accepts on its own.
     ''' </summary>
-    Private Function ExtractDigits(ByVal o As String) As String
-        Dim t As StringBuilder = New StringBuilder()
-        For u = 0 To o.Length - 1
-            If IsNumeric(o(u)) Then t.Append(o(u))
+    Private Function ExtractDigits(ByVal text As String) As String
+        Dim digits As StringBuilder = New StringBuilder()
+        For i = 0 To text.Length - 1
+            If IsNumeric(text(i)) Then digits.Append(text(i))
         Next
-        Return t.ToString()
+        Return digits.ToString()
     End Function
     ''' <summary>
     ''' Keeps, in order, the items IsNumeric accepts. Empty input gives an empty array.
     ''' </summary>
-    Private Function FilterNumericItems(ByVal o() As String) As String()
-        Dim t As List(Of String) = New List(Of String)
-        For u = 0 To o.Length - 1
-            If IsNumeric(o(u)) Then t.Add(o(u))
+    Private Function FilterNumericItems(ByVal items() As String) As String()
+        Dim kept As List(Of String) = New List(Of String)
+        For i = 0 To items.Length - 1
+            If IsNumeric(items(i)) Then kept.Add(items(i))
         Next
-        Return t.ToArray()
+        Return kept.ToArray()
     End Function
 
     Public Function 返回低频彩票数据(ByVal 低频线路 As Integer) As List(Of String())

@@ -142,7 +142,7 @@ Partial Public Class LotteryScraper
 
     Public Class 获取彩票网最新开奖时间
         Inherits LotteryScraper
-        Private _selectedIndexes As New List(Of Integer)
+        Private _selectedRoutes As New List(Of Integer)
         Private _drawTimeResults As New List(Of DateTime)
         Public Sub New()
         End Sub
@@ -154,18 +154,18 @@ Partial Public Class LotteryScraper
             Dim isupdated As Integer
             Dim ths As New List(Of Threading.Thread)
             Dim sw As New Stopwatch
-            Me._selectedIndexes.Clear()
+            Me._selectedRoutes.Clear()
             Me._drawTimeResults.Clear()
             For i As Integer = 0 To RouteNumbers.Length - 1
                 If RouteLotteries(i).Contains("站点正常") Then
-                    Me._selectedIndexes.Add(RouteNumbers(i))
+                    Me._selectedRoutes.Add(RouteNumbers(i))
                     Me._drawTimeResults.Add(Nothing)
                     ths.Add(New Threading.Thread(AddressOf FetchDrawTimeWorker))
                 End If
             Next
             For i As Integer = 0 To ths.Count - 1
                 ths(i).IsBackground = True
-                ' The index is the worker's own slot in _selectedIndexes and _drawTimeResults.
+                ' The index is the worker's own slot in _selectedRoutes and _drawTimeResults.
                 ths(i).Start(i)
             Next
             Dim dt As DateTime = Nothing
@@ -188,20 +188,20 @@ Partial Public Class LotteryScraper
             Next
             Return dt
         End Function
-        Private Sub FetchDrawTimeWorker(ByVal o As Object)
+        Private Sub FetchDrawTimeWorker(ByVal slot As Object)
 
             Dim m_down_list As New List(Of String())
             Dim sw As New Stopwatch
             Dim 重试 As New LotteryScraper
             重试.彩票名称 = "重庆时时彩"
-            重试.线路 = Me._selectedIndexes(CInt(o))
+            重试.线路 = Me._selectedRoutes(CInt(slot))
             Try
                 sw.Restart()
                 m_down_list = 重试.手动下载数据("下载", 1, 0)
                 sw.Stop()
 
                 If m_down_list.Count > 0 Then
-                    Me._drawTimeResults(CInt(o)) = 重试.更新时间点
+                    Me._drawTimeResults(CInt(slot)) = 重试.更新时间点
                 End If
 
             Catch ex As Exception
@@ -322,7 +322,7 @@ Partial Public Class LotteryScraper
 
     Public Shared Function 返回农历(ByVal dateValue As DateTime) As String
         Dim day As Integer
-        Dim flag As Boolean
+        Dim isLeapMonth As Boolean
         Dim leapMonth As Integer
         Dim month As Integer
         Dim year As Integer
@@ -332,17 +332,17 @@ Partial Public Class LotteryScraper
         ' In ChineseLunisolarCalendar a leap year has 13 months; the leap month repeats the
         ' previous one. With leapMonth 7, month 7 is leap 6 and month 9 is 8.
         leapMonth = LunarCalendar.GetLeapMonth(year)
-        flag = False
+        isLeapMonth = False
         If (leapMonth > 0) Then
             If (leapMonth = month) Then
-                flag = True
+                isLeapMonth = True
                 ' Interlocked.Decrement lowers month by one; the Math.Max result is discarded.
                 System.Math.Max(System.Threading.Interlocked.Decrement(month), (month + 1))
             ElseIf (month > leapMonth) Then
                 System.Math.Max(System.Threading.Interlocked.Decrement(month), (month + 1))
             End If
         End If
-        Return (GetLunisolarYear(year) & "年" & If(flag, "闰", String.Empty) & GetLunisolarMonth(month) & "月" & GetLunisolarDay(day))
+        Return (GetLunisolarYear(year) & "年" & If(isLeapMonth, "闰", String.Empty) & GetLunisolarMonth(month) & "月" & GetLunisolarDay(day))
     End Function
 
 End Class

@@ -20,10 +20,10 @@ Partial Public Class LotteryScraper
         Me.WorkerThread.Abort()
     End Sub
 
-    Private Function FetchPage(ByVal o As String) As String
+    Private Function FetchPage(ByVal fileName As String) As String
         Try
             Dim u As New 返回网页源码
-            Return u.DownloadPage("http://update.example/" & o, System.Text.Encoding.UTF8)
+            Return u.DownloadPage("http://update.example/" & fileName, System.Text.Encoding.UTF8)
         Catch ex As Exception
             Return "0"
         End Try
@@ -49,24 +49,24 @@ Partial Public Class LotteryScraper
         If 彩票名称.Contains("重庆") = False And 彩票名称.Contains("新疆") = False And 彩票名称.Contains("江西") = False And 彩票名称.Contains("天津") = False Then Exit Sub
         IsChoosingRoute = True '防止重入
 
-        Dim ThreadStopWatingCount As Integer
+        Dim EndedThreadCount As Integer
 
 
         Dim tds As New List(Of Thread)
         Dim MaxSpeed As Integer
         Dim SpeedLine As Integer
         Dim sp As New Stopwatch
-        Dim Lib_tssl_tmp As ToolStripStatusLabel
+        Dim SavedStatusLabel As ToolStripStatusLabel
 
 
         Dim i As Integer
 
-        Lib_tssl_tmp = StatusLabel
+        SavedStatusLabel = StatusLabel
         StatusLabel.Text = "正在获取最快更新线路"
         System.Windows.Forms.Application.DoEvents()
 
 
-        ' The real label is kept in Lib_tssl_tmp and put back at the end.
+        ' The real label is kept in SavedStatusLabel and put back at the end.
         StatusLabel = New ToolStripStatusLabel
 
         CandidateRoutes.Clear()
@@ -95,15 +95,15 @@ Partial Public Class LotteryScraper
         sp.Restart()
         ' Waits until every thread has ended or 10 seconds have passed, pumping UI messages
         ' meanwhile.
-        Do Until ThreadStopWatingCount = tds.Count _
+        Do Until EndedThreadCount = tds.Count _
             OrElse sp.ElapsedMilliseconds >= 10000
             '如果超时，强制结束线程
-            ThreadStopWatingCount = 0
+            EndedThreadCount = 0
             For i = 0 To tds.Count - 1
                 If tds(i).IsAlive = True Then
                     System.Windows.Forms.Application.DoEvents()
                 Else
-                    ThreadStopWatingCount = ThreadStopWatingCount + 1
+                    EndedThreadCount = EndedThreadCount + 1
                 End If
             Next
         Loop
@@ -137,7 +137,7 @@ Partial Public Class LotteryScraper
             线路 = SpeedLine
         End If
 
-        StatusLabel = Lib_tssl_tmp
+        StatusLabel = SavedStatusLabel
         StatusLabel.Text = "重新获取（" & SpeedLine & "线）"
         System.Windows.Forms.Application.DoEvents()
 

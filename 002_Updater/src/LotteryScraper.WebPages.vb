@@ -204,12 +204,12 @@ Partial Public Class LotteryScraper
         End Try
     End Sub
 
-    Private Function FetchPostPageWithCookies(ByVal RefPageURI As System.Uri, ByRef Cookies As String, ByVal PostPageURI As System.Uri, ByVal miyao密码 As String, ByVal 代理IP As String) As String
+    Private Function FetchPostPageWithCookies(ByVal RefPageURI As System.Uri, ByRef Cookies As String, ByVal PostPageURI As System.Uri, ByVal PostMsg As String, ByVal 代理IP As String) As String
 
         LotteryScraper.post参数.RefPageUri = RefPageURI
         LotteryScraper.post参数.Cookies = Cookies
         LotteryScraper.post参数.PostPageUri = PostPageURI
-        LotteryScraper.post参数.PostMsg = miyao密码
+        LotteryScraper.post参数.PostMsg = PostMsg
         LotteryScraper.post参数.Proxy = 代理IP
         Net.ServicePointManager.DefaultConnectionLimit = 10000
         FetchedPage = ""
@@ -334,19 +334,19 @@ Partial Public Class LotteryScraper
 
     End Sub
 
-    Private Shared Function ReadInternetCookie(ByVal o As String) As String
-        Dim t As Integer = 256 ' Safe default, as we can re-size it if need be.
+    Private Shared Function ReadInternetCookie(ByVal url As String) As String
+        Dim size As Integer = 256 ' Safe default, as we can re-size it if need be.
 
-        Dim sb As New StringBuilder(t)
+        Dim sb As New StringBuilder(size)
 
-        If Not InternetGetCookieEx(o, Nothing, sb, t, &H2000, IntPtr.Zero) Then
+        If Not InternetGetCookieEx(url, Nothing, sb, size, &H2000, IntPtr.Zero) Then
 
-            If t < 0 Then
+            If size < 0 Then
                 Return Nothing
             End If
 
-            sb = New StringBuilder(t)
-            If Not InternetGetCookieEx(o, Nothing, sb, t, &H2000, IntPtr.Zero) Then
+            sb = New StringBuilder(size)
+            If Not InternetGetCookieEx(url, Nothing, sb, size, &H2000, IntPtr.Zero) Then
                 Return Nothing
             End If
         End If
@@ -354,8 +354,8 @@ Partial Public Class LotteryScraper
         Return sb.ToString().Replace("; ", ";")
     End Function
 
-    Public Shared Sub WriteCookiesToDisk(ByVal file__1 As String, ByVal cookieJar As CookieContainer)
-        Using stream As Stream = File.Create(file__1)
+    Public Shared Sub WriteCookiesToDisk(ByVal fileName As String, ByVal cookieJar As CookieContainer)
+        Using stream As Stream = File.Create(fileName)
             Try
                 Console.Out.Write("Writing cookies to disk... ")
                 Dim formatter As System.Runtime.Serialization.Formatters.Binary.BinaryFormatter = New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter()
@@ -366,9 +366,9 @@ Partial Public Class LotteryScraper
             End Try
         End Using
     End Sub
-    Public Shared Function ReadCookiesFromDisk(ByVal file__1 As String) As CookieContainer
+    Public Shared Function ReadCookiesFromDisk(ByVal fileName As String) As CookieContainer
         Try
-            Using stream As Stream = File.Open(file__1, FileMode.Open)
+            Using stream As Stream = File.Open(fileName, FileMode.Open)
                 Console.Out.Write("Reading cookies from disk... ")
                 Dim formatter As System.Runtime.Serialization.Formatters.Binary.BinaryFormatter = New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter()
                 formatter.Binder = New CookieSerializationBinder()
