@@ -164,10 +164,8 @@ Partial Public Class LotteryScraper
     Public Function PK10期号转标准(期号 As String, ByVal 开奖时间 As DateTime) As String
         '北京赛车(PK10)时间流逝
         Dim time1 As DateTime
-        Dim time2 As DateTime
         Dim k As Integer
         time1 = CDate(Format(开奖时间, "yyyy-MM-dd") + " 09:05:00")
-        time2 = CDate(Format(Now, "yyyy-MM-dd") + " 09:04:00")
         ' The draw index counts 5-minute slots from 09:05 of the draw's day. For example, 09:17
         ' gives 12 minutes, so Floor(2.4) + 1 = 3.
         k = Math.Floor((开奖时间 - time1).TotalMinutes / 5) + 1

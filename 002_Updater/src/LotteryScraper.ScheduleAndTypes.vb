@@ -246,8 +246,6 @@ Partial Public Class LotteryScraper
             ' Process-wide setting; it affects every later connection.
             System.Net.ServicePointManager.DefaultConnectionLimit = 10000
 
-            Dim rwc As WebClient = Me._webClient
-
             Me._encoding = 编码 '源码的编码方式
             Me._pageSource = ""
             Me._hasError = 0
@@ -263,7 +261,6 @@ Partial Public Class LotteryScraper
             Me._webClient.Dispose()
             s.Stop()
             GC.Collect()
-            rwc = Nothing
             Return Me._pageSource
         End Function
     End Class
@@ -299,22 +296,22 @@ Partial Public Class LotteryScraper
 
     '计算并返回农历月份
     Shared Function GetLunisolarMonth(ByVal month As Integer) As String
-        If ((month < 13) AndAlso (month > 0)) Then
-            Return MonthNames((month - 1))
+        If month < 13 AndAlso month > 0 Then
+            Return MonthNames(month - 1)
         End If
         Throw New ArgumentOutOfRangeException("month")
     End Function
 
     Shared Function GetLunisolarDay(ByVal day As Integer) As String
-        If ((day > 0) AndAlso (day < 32)) Then
+        If day > 0 AndAlso day < 32 Then
             Select Case day
                 Case 20, 30
                     ' Day 20 gives DayNames(1)+SeasonNames(1); day 30 gives
                     ' DayNames(2)+SeasonNames(1).
-                    Return (DayNames(CInt(Math.Floor(CDbl(((day - 1) / 10))))) + SeasonNames(1))
+                    Return DayNames((day - 1) \ 10) + SeasonNames(1)
                 Case Else
                     ' Day 15 gives SeasonNames(1)+DayNames(4).
-                    Return (SeasonNames(CInt(Math.Floor(CDbl(((day - 1) / 10))))) + DayNames(((day - 1) Mod 10)))
+                    Return SeasonNames((day - 1) \ 10) + DayNames((day - 1) Mod 10)
             End Select
         End If
         Throw New ArgumentOutOfRangeException("day")
@@ -333,16 +330,15 @@ Partial Public Class LotteryScraper
         ' previous one. With leapMonth 7, month 7 is leap 6 and month 9 is 8.
         leapMonth = LunarCalendar.GetLeapMonth(year)
         isLeapMonth = False
-        If (leapMonth > 0) Then
-            If (leapMonth = month) Then
+        If leapMonth > 0 Then
+            If leapMonth = month Then
                 isLeapMonth = True
-                ' Interlocked.Decrement lowers month by one; the Math.Max result is discarded.
-                System.Math.Max(System.Threading.Interlocked.Decrement(month), (month + 1))
-            ElseIf (month > leapMonth) Then
-                System.Math.Max(System.Threading.Interlocked.Decrement(month), (month + 1))
+                month -= 1
+            ElseIf month > leapMonth Then
+                month -= 1
             End If
         End If
-        Return (GetLunisolarYear(year) & "年" & If(isLeapMonth, "闰", String.Empty) & GetLunisolarMonth(month) & "月" & GetLunisolarDay(day))
+        Return GetLunisolarYear(year) & "年" & If(isLeapMonth, "闰", String.Empty) & GetLunisolarMonth(month) & "月" & GetLunisolarDay(day)
     End Function
 
 End Class

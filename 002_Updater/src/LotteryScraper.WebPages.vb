@@ -233,7 +233,6 @@ Partial Public Class LotteryScraper
         System.GC.Collect()
         Dim cRequest As System.Net.HttpWebRequest = System.Net.WebRequest.Create(LotteryScraper.post参数.PostPageUri)
         Try
-            cRequest = System.Net.WebRequest.Create(LotteryScraper.post参数.PostPageUri)
             cRequest.Method = "POST"
             cRequest.Accept = "text/htmlapplication/xhtml+xmlapplication/xmlq=0.9," '可接受的内容类型
             cRequest.Headers("Accept-Language") = "zh-cn" '可接受语言
@@ -280,7 +279,6 @@ Partial Public Class LotteryScraper
         End Try
 
         Dim myStreamReader As New StreamReader(cResponse.GetResponseStream, PageEncoding)
-        Dim _sBuilder As New StringBuilder
 
         Try
             If ar Is Nothing Then
@@ -316,7 +314,6 @@ Partial Public Class LotteryScraper
         End Try
 
         Dim myStreamReader As New StreamReader(cResponse.GetResponseStream, PageEncoding)
-        Dim _sBuilder As New StringBuilder
 
         Try
             If ar Is Nothing Then
