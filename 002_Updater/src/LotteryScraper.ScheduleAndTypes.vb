@@ -4,9 +4,6 @@ Imports System.Net
 Imports System.Globalization
 Partial Public Class LotteryScraper
 
-    '农历月份中文名称数组
-    '农历每月天数中文名称数组
-
     ''' <summary>
     ''' Fills two parallel lists: SchedulePeriods holds zero-padded periods ("001"...), ScheduleTimes
     ''' holds the draw time of day at the same index. Period N sits at index N-1.

@@ -55,8 +55,10 @@ Partial Public Class LotteryScraper
     Private Shared HeavenlyStems As String() = {"", "", "", "", "", "", "", "", "", ""}
     Private Shared EarthlyBranches As String() = {"", "", "", "", "", "", "", "", "", "", "", ""}
     Private Shared ZodiacAnimals As String() = {"", "", "", "", "", "", "", "", "", "", "", ""}
+    '农历月份中文名称数组
     Private Shared MonthNames As String() = {"", "", "", "", "", "", "", "", "", "", "", ""}
     Private Shared SeasonNames As String() = {"", "", "", ""}
+    '农历每月天数中文名称数组
     Private Shared DayNames As String() = {"", "", "", "", "", "", "", "", "", ""}
     Declare Sub InternetGetCookie Lib "wininet.dll" Alias "InternetGetCookieA" (ByVal lpszUrl As String, ByVal lpszCookieName As String, ByVal lpCookieData As String, ByRef lpdwSize As Integer)
     Declare Sub InternetSetCookie Lib "wininet.dll" Alias "InternetSetCookieA" (ByVal lpszUrl As String, ByVal lpszCookieName As String, ByVal lpszCookieData As String)
